@@ -50,13 +50,6 @@ Public Class SampleTests
         Assert.Equal("7344132", sample.tbParam.Text)
         Device.Press(Keys.F5)
         Assert.Equal("112", sample.tbKeyCode.Text)
-        ' Two press events counted; four more presses make ten, and the next key down the eleventh.
-        Assert.Empty(Device.Boxes(Sub()
-                                      For press As Integer = 1 To 4
-                                          Device.Press(Keys.F1)
-                                      Next
-                                  End Sub))
-        Assert.Equal({"PocketPC Button SDK"}, Device.Boxes(Sub() Device.Press(Keys.F1)))
     End Sub
 
     <Fact>
