@@ -111,7 +111,7 @@ Public Class SampleTests
     End Sub
 
     ''' <summary>
-    ''' Form1 with no control focused: a key message goes to the form's own window.
+    ''' Form1 that takes a key message into its own window, as a key does when no control has the focus.
     ''' </summary>
     Private Class KeyedForm1
         Inherits PocketPCButtonSample.Form1
