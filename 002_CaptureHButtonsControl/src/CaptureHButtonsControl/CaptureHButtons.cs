@@ -190,45 +190,50 @@ namespace CaptureHButtonsControl
 
 
 
-            // A subkey name containing "40" is read as hex from just after the first "40". For
-            // example, "40C1" gives 0xC1 = 193. Names without "40" are skipped.
-            for (int cnt = 0; cnt < rk.SubKeyCount; cnt++)
+            // A subkey name that starts with "40" is read as hex from just after that "40". For
+            // example, "40C1" gives 0xC1 = 193. Other names are skipped.
+            try
             {
-
-            //home key = 0000-806E
-            // 806F starts 40,41-4000,4001-403F,403E
-            
-            // Find hex keys that start with 40
-                keypos = keys[cnt].IndexOf("40");
-                if ( keypos != -1)
+                for (int cnt = 0; cnt < rk.SubKeyCount; cnt++)
                 {
-                    // Convert form hex to dec
-                    hex = System.Int32.Parse(keys[cnt].Substring(keypos +2, keys[cnt].Length - keypos - 2), System.Globalization.NumberStyles.HexNumber);
-                    //Register the device as active through
-                    // returns 0 pass, 1401 registered already, 1407 non existant.
-                    bool  bval;
-                    // Modifiers are Shift|Modkeyup = 0x04|0x1000 = 0x1004. The id equals the key
-                    // code, so WM_HOTKEY's WParam is the code that the list lookups expect.
-                    bval = RegisterHotKey(mWnd.Hwnd, hex, KeyModifiers.Shift |  KeyModifiers.Modkeyup, hex);
-                    if( bval == true)
+
+                //home key = 0000-806E
+                // 806F starts 40,41-4000,4001-403F,403E
+            
+                // Find hex keys that start with 40
+                    keypos = keys[cnt].IndexOf("40");
+                    if ( keypos == 0)
                     {
-                        // BinarySearch with a null comparer needs ascending order, so the list is
-                        // re-sorted after each add. The search also keeps a code from being
-                        // recorded twice.
-                        if( mWnd.registered_buttons.BinarySearch(0, mWnd.registered_buttons.Count, hex, null) < 0 )
+                        // Convert form hex to dec
+                        hex = System.Int32.Parse(keys[cnt].Substring(keypos +2, keys[cnt].Length - keypos - 2), System.Globalization.NumberStyles.HexNumber);
+                        //Register the device as active through
+                        // returns 0 pass, 1401 registered already, 1407 non existant.
+                        bool  bval;
+                        // Modifiers are Shift|Modkeyup = 0x04|0x1000 = 0x1004. The id equals the key
+                        // code, so WM_HOTKEY's WParam is the code that the list lookups expect.
+                        bval = RegisterHotKey(mWnd.Hwnd, hex, KeyModifiers.Shift |  KeyModifiers.Modkeyup, hex);
+                        if( bval == true)
                         {
-                            mWnd.registered_buttons.Add(hex);
-                            mWnd.registered_buttons.Sort();
+                            // BinarySearch with a null comparer needs ascending order, so the list is
+                            // re-sorted after each add. The search also keeps a code from being
+                            // recorded twice.
+                            if( mWnd.registered_buttons.BinarySearch(0, mWnd.registered_buttons.Count, hex, null) < 0 )
+                            {
+                                mWnd.registered_buttons.Add(hex);
+                                mWnd.registered_buttons.Sort();
+                            }
                         }
-                    }
-                    else
-                    {
-                        iError = true;
+                        else
+                        {
+                            iError = true;
+                        }
                     }
                 }
             }
-
-            rk.Close();
+            finally
+            {
+                rk.Close();
+            }
 
             if(iError == true)
             {

@@ -44,9 +44,9 @@ namespace CaptureHButtonsControl.Tests
         }
 
         [Fact]
-        public void RegisterAllButtonsRegistersTheSubkeysHolding40AndSkipsTheRest()
+        public void RegisterAllButtonsRegistersTheSubkeysStartingWith40AndSkipsTheRest()
         {
-            Device.Buttons("4070", "40C1", "Settings");
+            Device.Buttons("4070", "40C1", "Settings", "C140", "0040-806E");
             Assert.True(buttons.RegisterAllButtons());
             Assert.True(buttons.UnregisterButton(112));
             Assert.True(buttons.UnregisterButton(0xC1));
