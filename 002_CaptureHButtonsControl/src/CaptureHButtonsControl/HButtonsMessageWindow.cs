@@ -33,9 +33,7 @@ namespace CaptureHButtonsControl
 		{
 			
 			// Need to detect key pressed ID in WParam register
-			int iMsg = msg.Msg;
-
-			if(iMsg == WM_HOTKEY)
+			if(msg.Msg == WM_HOTKEY)
 			{
 				if(OurEventHandler !=null)
 				{
